@@ -48,7 +48,8 @@ Partial Public Class manage_votes
             closeconn()
             Return tmp_int
         Catch ex As Exception
-            'do nothing
+            closeconn()
+            Throw
         End Try
     End Function
     Public Function db_exec_scalar(ByVal query As String) As Object
@@ -59,7 +60,7 @@ Partial Public Class manage_votes
             closeconn()
             Return tmp_obj
         Catch ex As Exception
-            'do nothing
+            Throw
         Finally
             ' Runs even on failure; a second closeconn is harmless because of the state checks.
             closeconn()
@@ -74,7 +75,7 @@ Partial Public Class manage_votes
             comm.CommandText = query
             dr = comm.ExecuteReader()
         Catch ex As Exception
-            'do nothing
+            Throw
         End Try
     End Sub
 
@@ -87,7 +88,7 @@ Partial Public Class manage_votes
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception
-            'do nothing
+            Throw
         End Try
     End Sub
 

@@ -32,7 +32,7 @@ Public Class Tests
     End Sub
 
     <Fact>
-    Public Sub Data_calls_work_and_survive_bad_sql()
+    Public Sub Data_calls_work_and_report_bad_sql()
         AppDomain.CurrentDomain.SetData(".appVPath", "/")
         HttpContext.Current = New HttpContext(New HttpRequest("", "http://localhost/", ""), New HttpResponse(TextWriter.Null))
         Dim m As New manage_votes("Data Source=" & Path.GetTempFileName())
@@ -43,8 +43,9 @@ Public Class Tests
         Assert.Equal(2, dt.Rows.Count)
         m.db_exec_reader("select * from candidate")
         m.closeconn()
-        Assert.Equal(0, m.db_exec("bad sql"))
-        Assert.Null(m.db_exec_scalar("bad sql"))
+        For Each bad As Action In {Sub() m.db_exec("x"), Sub() m.db_exec_scalar("x"), Sub() m.db_exec_reader("x"), Sub() m.db_fill_table(dt, "x")}
+            Assert.ThrowsAny(Of Exception)(bad)
+        Next
         Assert.Equal(2L, m.db_exec_scalar("select count(*) from candidate"))
     End Sub
 End Class
