@@ -103,7 +103,7 @@ Partial Public Class manage_votes
 
         Catch ex As Exception
             ' Written as an HTML comment so it is hidden from the rendered page.
-            Response.Write("<!-- Error Description" + ex.Message.ToString + "-->")
+            Response.Write("<!-- Error Description" + ex.Message + "-->")
         End Try
     End Sub
 
